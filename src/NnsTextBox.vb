@@ -1,0 +1,24 @@
+Namespace NnsTextBox
+    ''' <summary>
+    ''' 入力バイト数（Shift_JIS）を制限するテキストボックス
+    ''' </summary>
+    Public Class NnsTextBox
+        Inherits TextBox
+
+        Private Shared ReadOnly Shift_JIS As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_JIS")
+        Public MaxByte As Integer
+
+        Protected Overrides Sub OnTextChanged(ByVal e As EventArgs)
+            If MaxByte > 0 AndAlso Shift_JIS.GetByteCount(Me.Text) > MaxByte Then
+                Dim str As String = Me.Text
+                Do While Shift_JIS.GetByteCount(str) > MaxByte
+                    str = str.Substring(0, str.Length - 1)
+                Loop
+                Me.Text = str
+                Me.SelectionStart = str.Length
+                Exit Sub
+            End If
+            MyBase.OnTextChanged(e)
+        End Sub
+    End Class
+End Namespace
