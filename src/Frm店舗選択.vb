@@ -36,7 +36,7 @@ Public Class Frm店舗選択
         Next
     End Sub
 
-    Private Sub Frm店舗選択_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
+    Private Sub Frm店舗選択_VisibleChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.VisibleChanged
         For i As Integer = 0 To mintTenpo_Max - 1
             clbTenpo.SetItemChecked(i, mudtTENPO_SET(i).blnTSEL)
         Next

@@ -60,8 +60,14 @@ Public Class Frm集計合計
         mintTENPO_Free_MAX = 0
     End Sub
 
-    Private Sub Frm集計合計_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
+    '-- 表示のたびに集計する（Shown は初回の表示にしか起きない）--
+    Private Sub Frm集計合計_VisibleChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.VisibleChanged
+        If Not Me.Visible Then Exit Sub
         If gobjCommDB.FncGET_MSG(37, 37) Then mlblMsg.Text = gobjCommDB.mstrMsg_1
+        Me.BeginInvoke(New MethodInvoker(AddressOf sub集計))
+    End Sub
+
+    Private Sub sub集計()
         Me.Refresh()
         gudtOutTable_1 = fnc集計()
         Me.Close()

@@ -20,7 +20,7 @@ Partial Class mFrmSK5018
 
     Private Sub subClose_Idle(ByVal sender As Object, ByVal e As EventArgs)
         For Each frm As Form In Application.OpenForms
-            If frm.Modal Then Return
+            If frm.Modal AndAlso frm.Visible Then Return
         Next
         RemoveHandler Application.Idle, AddressOf subClose_Idle
         Me.Enabled = True

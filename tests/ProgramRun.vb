@@ -66,6 +66,20 @@ Public Class ProgramRun
                       End Sub)
     End Function
 
+    '-- an input box: the text typed and OK --
+    Public Function Answer(ByVal text As String) As ProgramRun
+        Return [When](Function() Top() IsNot Nothing AndAlso Top().Controls.OfType(Of TextBox)().Any() AndAlso Not TypeOf Top() Is Frmプリント範囲,
+                      Sub()
+                          Top().Controls.OfType(Of TextBox)().First().Text = text
+                          CType(Top().AcceptButton, Button).PerformClick()
+                      End Sub)
+    End Function
+
+    '-- the lines of the pages a report run laid out --
+    Public Shared Function PageTexts(ByVal doc As DataDynamics.ActiveReports.Document) As List(Of String)
+        Return doc.Pages.Select(Function(p) String.Join("|", p.Items.Where(Function(i) i.Text <> "").Select(Function(i) i.Text))).ToList()
+    End Function
+
     Public Shared Function Button(ByVal frm As Form, ByVal text As String) As Button
         Return frm.Controls.OfType(Of Button)().First(Function(b) b.Text = text)
     End Function
