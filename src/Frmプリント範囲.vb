@@ -218,9 +218,6 @@ Public Class Frmプリント範囲
         If e.KeyCode >= Keys.F1 And e.KeyCode <= Keys.F12 Then
             e.Handled = True
             subFkey_Go(e.KeyCode - Keys.F1 + 1 + If(e.Shift, 12, 0))
-        ElseIf e.KeyCode = Keys.Enter Then
-            e.Handled = True
-            Me.SelectNextControl(Me.ActiveControl, True, True, True, True)
         End If
     End Sub
 

@@ -45,7 +45,8 @@ Public Class ConditionScreenTests
                 f.ActiveControl = f.txt日付From
                 f.txt日付From.Text = "2026/99/99"
                 f.ActiveControl = f.btn店舗選択
-            End Sub).Key(3).OnScreen(Sub(f) seen = f.txt日付From.Text & Footer(f)).Key(1).Run()
+                PressKey(f, Keys.F3)
+            End Sub).OnScreen(Sub(f) seen = f.txt日付From.Text & Footer(f)).Key(1).Run()
         Assert.Equal(Format(Now, "yyyy/MM/dd"), seen)
         Assert.Equal(1, newGo)
     End Sub
@@ -53,7 +54,7 @@ Public Class ConditionScreenTests
     <Fact>
     Public Sub OperatorChangeIsCheckedInTheStaffMasterAndKeptAfterF1()
         Dim seen As New List(Of String)
-        Call New ProgramRun().Key(13).Answer("77").OnScreen(Sub(f) seen.Add(f.CntHP.mcntHP_NAME(8) & " " & f.CntFP.mcntFPstrMsg)).
+        Call New ProgramRun().OnScreen(Sub(f) PressKey(f, Keys.F1 Or Keys.Shift)).Answer("77").OnScreen(Sub(f) seen.Add(f.CntHP.mcntHP_NAME(8) & " " & f.CntFP.mcntFPstrMsg)).
             Key(13).Answer("25").OnScreen(Sub(f) seen.Add(f.CntHP.mcntHP_NAME(8) & " " & f.CntFP.mcntFPstrMsg & " " & gintIni担当Level)).Key(1).Run()
         Call New ProgramRun(keepSettings:=True).OnScreen(Sub(f) seen.Add(f.CntHP.mcntHP_NAME(8) & " " & gintIni担当Level)).Key(1).Run()
         Assert.Equal({"00001 " & ProgramRun.Message(87), "00025 佐藤　花子 3", "00025 3"}, seen)
@@ -118,6 +119,11 @@ Public Class ConditionScreenTests
         End Using
         Assert.Matches("期間指定\s+月\s+次", PdfText(pdf))
         File.Delete(ProgramRun.DefinitionFile)
+    End Sub
+
+    '-- a key pressed on the condition screen, as its key handler gets it --
+    Private Shared Sub PressKey(ByVal f As Form, ByVal key As Keys)
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {New KeyEventArgs(key)})
     End Sub
 
     Public Shared Function PdfText(ByVal pdf As String) As String

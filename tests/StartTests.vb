@@ -36,4 +36,19 @@ Public Class StartTests
         File.Delete(ProgramRun.DefinitionFile)
     End Sub
 
+    '-- as a user runs it: with the database out of reach, the program's own message, then it ends --
+    <Fact>
+    Public Sub WithoutTheDatabaseTheProgramSaysSoAndEnds()
+        Dim ini As String = Path.Combine(ProgramRun.Folder, "INI", "Common.xml")
+        Dim sjis As Text.Encoding = Text.Encoding.GetEncoding("Shift_JIS")
+        File.WriteAllText(ini, File.ReadAllText(Path.Combine(ProgramRun.Folder, "Common.orig.xml"), sjis).Replace("Port=55432", "Port=1"), sjis)
+        Using p As Diagnostics.Process = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("mono", "SK5018.exe") With {.WorkingDirectory = ProgramRun.Folder, .UseShellExecute = False})
+            Using ok As Diagnostics.Process = Diagnostics.Process.Start("xdotool", "search --sync --name ""^OK$"" mousemove --window %1 8 8 click 1")
+                Assert.True(ok.WaitForExit(30000))                   'the message box was there and was answered
+            End Using
+            Assert.True(p.WaitForExit(30000))
+        End Using
+        File.Copy(Path.Combine(ProgramRun.Folder, "Common.orig.xml"), ini, True)
+    End Sub
+
 End Class
