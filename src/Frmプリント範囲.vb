@@ -78,10 +78,9 @@ Public Class Frmプリント範囲
 #Region "画面作成"
     Private Sub Frmプリント範囲_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         glngIni担当者 = modSK5018.glngIni担当者
+        sub初期値_Set()
         For i As Integer = 1 To 20
             With gudt項目Data(i)
-                mTxt(i * 2 - 1).Text = fnc初期値(i, False)
-                mTxt(i * 2).Text = fnc初期値(i, True)
                 If .mintFlag = 0 Then Continue For
                 Dim intX As Integer = .mintPosX, intY As Integer = .mintPosY
                 Me.Controls.Add(New Label With {.Text = gudt項目Data(i).mstrName.Trim, .Location = New Point(intX - 170, intY + 4),
@@ -121,6 +120,13 @@ Public Class Frmプリント範囲
         txt.TextAlign = If(intNote = 2, HorizontalAlignment.Left, HorizontalAlignment.Right)
         txt.ImeMode = ImeMode.Disable
         Me.Controls.Add(txt)
+    End Sub
+
+    Private Sub sub初期値_Set()
+        For i As Integer = 1 To 20
+            mTxt(i * 2 - 1).Text = fnc初期値(i, False)
+            mTxt(i * 2).Text = fnc初期値(i, True)
+        Next
     End Sub
 
     '-- 日付項目（Note=2）の初期値は起動日、品番は文字、他は InitFrom / InitTo --
@@ -253,10 +259,7 @@ Public Class Frmプリント範囲
 
     Private Sub sub中止()
         mblnChk_Cancel = True
-        For i As Integer = 1 To 20
-            mTxt(i * 2 - 1).Text = fnc初期値(i, False)
-            mTxt(i * 2).Text = fnc初期値(i, True)
-        Next
+        sub初期値_Set()
         ReDim mintErr(20)
         mblnERR_On = False
         CntFP.mcntFPstrMsg = ""

@@ -99,7 +99,7 @@ Public Class Frm集計合計
         For Each kv As KeyValuePair(Of Integer, String()) In lstGroup
             lstSelect.Add(kv.Value(0) & " AS """ & kv.Value(1) & """")
         Next
-        Dim strGroup As String = String.Join(", ", lstSelect.ConvertAll(Function(s) s.Split(" "c)(0)))
+        Dim strGroup As String = String.Join(", ", lstGroup.ConvertAll(Function(kv) kv.Value(0)))
         If gPara取得(18).blnGetFlag Then
             lstSelect.Add("SUM(KOSU) AS ""URI_DKUBN_KOSU""")
             lstSelect.Add("SUM(URKEI) AS ""URI_DKUBN_URKEI""")
