@@ -105,7 +105,11 @@ Public Class ConditionScreenTests
         File.Copy(Path.Combine(ProgramRun.Folder, "Common.orig.xml"), Path.Combine(ProgramRun.Folder, "INI", "Common.xml"), True)
         Dim pdf As String = "/tmp/ﾃﾝﾀﾞｰ種別日報_SK5018.PDF"        'the settings' PDF folder and the default name
         File.Delete(pdf)
-        Dim click = Sub(name As String) Diagnostics.Process.Start("xdotool", "search --sync --name """ & name & """ mousemove --window %1 8 8 click 1").WaitForExit(30000)
+        Dim click = Sub(name As String)
+                        Using x As Diagnostics.Process = Diagnostics.Process.Start("xdotool", "search --sync --name """ & name & """ mousemove --window %1 8 8 click 1")
+                            If Not x.WaitForExit(30000) Then x.Kill()         'no stray click left for a later test
+                        End Using
+                    End Sub
         Using p As Diagnostics.Process = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("mono", "SK5018.exe 3") With {.WorkingDirectory = ProgramRun.Folder, .UseShellExecute = False})
             click("^F7")
             click("^Save$")
