@@ -47,6 +47,7 @@ Public Class ReportTests
         For Each s As String In {"自由選択", "本店", "駅前店", "ＶＩＳＡ", "58,000", "店舗計", "121,000"}
             Assert.Contains(s, text)
         Next
+        Assert.Matches("PGM-ID\s+SK5018\s+Ver 1\.0\.0\s+SEQ\s+\d+\n", text)         'the version once, clear of SEQ
     End Sub
 
 End Class
