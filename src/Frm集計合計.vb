@@ -70,7 +70,8 @@ Public Class Frm集計合計
     Private Sub sub集計()
         Me.Refresh()
         gudtOutTable_1 = fnc集計()
-        Me.Close()
+        '-- 結果で閉じる：ウィンドウマネージャーがこの画面をまだ活性にしていないと、Mono は Close を無視する --
+        Me.DialogResult = DialogResult.OK
     End Sub
 
     Private Function fnc集計() As DataTable

@@ -98,27 +98,27 @@ Public Class ConditionScreenTests
         File.Delete(ProgramRun.DefinitionFile)
     End Sub
 
-    '-- as a user runs it: the program started with an argument, F7 and Save clicked with the mouse --
+    '-- as a user runs it: the program started with an argument, F7, Enter in the save dialog, F1 --
     <Fact>
     Public Sub CommandLineArgumentTicksRadioGroup2()
         ProgramRun.Definition(Function(x) x.Replace("　Dummy,0,期間指定", "　Dummy,1,期間指定"))
         File.Copy(Path.Combine(ProgramRun.Folder, "Common.orig.xml"), Path.Combine(ProgramRun.Folder, "INI", "Common.xml"), True)
         Dim pdf As String = "/tmp/ﾃﾝﾀﾞｰ種別日報_SK5018.PDF"        'the settings' PDF folder and the default name
         File.Delete(pdf)
-        Dim click = Sub(name As String)
-                        Using x As Diagnostics.Process = Diagnostics.Process.Start("xdotool", "search --sync --name """ & name & """ mousemove --window %1 8 8 click 1")
-                            If Not x.WaitForExit(30000) Then x.Kill()         'no stray click left for a later test
+        Dim press = Sub(window As String, key As String)            'window: what it finds and does; the key from the keyboard
+                        Using x As Diagnostics.Process = Diagnostics.Process.Start("xdotool", "search --sync --onlyvisible --name " & window & " key --window 0 " & key)
+                            If Not x.WaitForExit(30000) Then x.Kill()         'no stray key left for a later test
                         End Using
                     End Sub
         Using p As Diagnostics.Process = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("mono", "SK5018.exe 3") With {.WorkingDirectory = ProgramRun.Folder, .UseShellExecute = False})
-            click("^F7")
-            click("^Save$")
+            press("""^SK5018[^ ]"" windowactivate --sync %1", "F7")       'the condition screen (xdotool reads only the ASCII of Mono's titles)
+            press("""^Save$""", "Return")                                  'the save dialog, made active by the window manager
             For i As Integer = 1 To 100
                 If File.Exists(pdf) AndAlso New FileInfo(pdf).Length > 0 Then Exit For
                 Thread.Sleep(200)
             Next
             Thread.Sleep(1000)
-            click("^F1[^ ]")
+            press("""^SK5018[^ ]"" windowactivate --sync %1", "F1")
             Assert.True(p.WaitForExit(30000))
         End Using
         Assert.Matches("期間指定\s+月\s+次", PdfText(pdf))

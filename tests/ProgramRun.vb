@@ -47,7 +47,7 @@ Public Class ProgramRun
         Return [When](Function() TypeOf Top() Is T, Sub() action(CType(Top(), T)))
     End Function
 
-    '-- the form on top: the last one opened that is visible (no window manager here to say which is active) --
+    '-- the form on top: the last one opened that is visible --
     Public Shared Function Top() As Form
         Return Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible)
     End Function

@@ -43,7 +43,7 @@ Public Class StartTests
         Dim sjis As Text.Encoding = Text.Encoding.GetEncoding("Shift_JIS")
         File.WriteAllText(ini, File.ReadAllText(Path.Combine(ProgramRun.Folder, "Common.orig.xml"), sjis).Replace("Port=55432", "Port=1"), sjis)
         Using p As Diagnostics.Process = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("mono", "SK5018.exe") With {.WorkingDirectory = ProgramRun.Folder, .UseShellExecute = False})
-            Using ok As Diagnostics.Process = Diagnostics.Process.Start("xdotool", "search --sync --name ""^OK$"" mousemove --window %1 8 8 click 1")
+            Using ok As Diagnostics.Process = Diagnostics.Process.Start("xdotool", "search --sync --onlyvisible --name ""^SK5018$"" windowactivate --sync %1 key --window 0 Return")
                 Dim answered As Boolean = ok.WaitForExit(30000)
                 If Not answered Then ok.Kill()
                 Assert.True(answered)                                'the message box was there and was answered
