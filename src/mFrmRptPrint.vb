@@ -19,15 +19,16 @@ Public Class mFrmRptPrint
         gobjCommDB.mintPrintSEQ_999 += 1
         Dim rpt As New RptSK5018_Out
         rpt.Run()
+        '-- 2・3 は出力後に結果で閉じる（まだ活性でない画面の Close を Mono は無視する）--
         Select Case gintPrintType
             Case 1
                 Viewer1.Document = rpt.Document
             Case 2
                 rpt.Document.Print(gstrPrinterNm)
-                Me.Close()
+                Me.DialogResult = DialogResult.OK
             Case 3
                 Call New DataDynamics.ActiveReports.Export.Pdf.PdfExport().Export(rpt.Document, gobjCommDB.mstrCSV_Write_File_Name)
-                Me.Close()
+                Me.DialogResult = DialogResult.OK
         End Select
     End Sub
 End Class

@@ -47,9 +47,10 @@ Public Class ProgramRun
         Return [When](Function() TypeOf Top() Is T, Sub() action(CType(Top(), T)))
     End Function
 
-    '-- the form on top: the last one opened that is visible --
+    '-- the form a user acts on: the last one opened that is visible, once the window manager has made it active --
     Public Shared Function Top() As Form
-        Return Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible)
+        Dim last As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible)
+        Return If(last Is Form.ActiveForm, last, Nothing)
     End Function
 
     '-- the save dialog (CSV / PDF): a file name typed and Save, or Cancel --
@@ -101,6 +102,7 @@ Public Class ProgramRun
     End Sub
 
     Public Sub Run(Optional ByVal seconds As Integer = 60)
+        Dim screen As Frmプリント範囲 = gFrmプリント範囲
         Dim th As New Thread(
             Sub()
                 Dim tmr As New System.Windows.Forms.Timer With {.Interval = 100}
@@ -113,6 +115,9 @@ Public Class ProgramRun
                     mError = ex
                 End Try
                 tmr.Stop()
+                '-- under a window manager the dialogs are owned by the screen; Mono's finalizer of an owned form lays out
+                '-- its owner, whose fonts may be finalized already, and ends this process: the screen lets them go --
+                screen.Dispose()
                 RemoveHandler Application.ThreadException, AddressOf Failed
             End Sub)
         th.SetApartmentState(ApartmentState.STA)
