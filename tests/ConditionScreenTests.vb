@@ -105,7 +105,7 @@ Public Class ConditionScreenTests
         File.Copy(Path.Combine(ProgramRun.Folder, "Common.orig.xml"), Path.Combine(ProgramRun.Folder, "INI", "Common.xml"), True)
         Dim pdf As String = "/tmp/ﾃﾝﾀﾞｰ種別日報_SK5018.PDF"        'the settings' PDF folder and the default name
         File.Delete(pdf)
-        Dim press = Sub(window As String, key As String)            'window: what it finds and does; the key from the keyboard
+        Dim press = Sub(window As String, key As String)            'window: what xdotool finds and does; key --window 0: typed into the active window, as on a keyboard
                         Using x As Diagnostics.Process = Diagnostics.Process.Start("xdotool", "search --sync --onlyvisible --name " & window & " key --window 0 " & key)
                             If Not x.WaitForExit(30000) Then x.Kill()         'no stray key left for a later test
                         End Using
