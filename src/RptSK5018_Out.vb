@@ -12,7 +12,7 @@ Public Class RptSK5018_Out
 #Region " 定数宣言 "
     ''' <summary>
     ''' These values are the item positions 1 to 20 in gFrmプリント範囲.gudt項目Data walked by Sub検索条件格納.
-    ''' C_店舗 and C_得意先 are also compared with mintFlag, and several are reused as control indexes in
+    ''' C_店舗, C_得意先 and C_担当者 are also compared with mintFlag, and several are reused as control indexes in
     ''' InitializeReport.
     ''' </summary>
     Private Const C_店舗 As Integer = 1
@@ -807,7 +807,7 @@ Public Class RptSK5018_Out
                             dtbTitle.Rows.Add(drw)
                         End If
                         '得意先
-                        If .mintFlag = C_得意先 Or .mintFlag = C_得意先 Then
+                        If .mintFlag = C_得意先 Or .mintFlag = C_担当者 Then
                             intJ = intJ + 1
                             drw = dtbTitle.NewRow
 
@@ -900,7 +900,7 @@ Public Class RptSK5018_Out
                             dtbTitle.Rows.Add(drw)
                         End If
                         '得意先
-                        If .mintFlag = C_得意先 Or .mintFlag = C_得意先 Then
+                        If .mintFlag = C_得意先 Or .mintFlag = C_担当者 Then
                             intJ = intJ + 1
                             drw = dtbTitle.NewRow
 
@@ -929,7 +929,7 @@ Public Class RptSK5018_Out
                         End If
 
                         '得意先
-                        If .mintFlag = C_得意先 Or .mintFlag = C_得意先 Then
+                        If .mintFlag = C_得意先 Or .mintFlag = C_担当者 Then
                             intJ = intJ + 1
                             drw = dtbTitle.NewRow
 
@@ -958,7 +958,7 @@ Public Class RptSK5018_Out
                         End If
 
                         '得意先
-                        If .mintFlag = C_得意先 Or .mintFlag = C_得意先 Then
+                        If .mintFlag = C_得意先 Or .mintFlag = C_担当者 Then
                             intJ = intJ + 1
                             drw = dtbTitle.NewRow
 
@@ -1135,7 +1135,7 @@ Public Class RptSK5018_Out
                             dtbTitle.Rows.Add(drw)
                         End If
                         '得意先
-                        If .mintFlag = C_得意先 Or .mintFlag = C_得意先 Then
+                        If .mintFlag = C_得意先 Or .mintFlag = C_担当者 Then
                             intJ = intJ + 1
                             drw = dtbTitle.NewRow
 

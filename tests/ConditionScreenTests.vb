@@ -80,7 +80,7 @@ Public Class ConditionScreenTests
 
     <Fact>
     Public Sub RadioGroupChoiceIsKeptAndNamedInTheReportHeader()
-        ProgramRun.Definition(Function(x) x.Replace("　Dummy,0,期間指定", "　Dummy,1,期間指定"))
+        ProgramRun.Definition(Function(x) x.Replace("　Dummy,0,期間指定", "　Dummy,1,期間指定").Replace("店舗コード*:    ,0010", "店舗コード*:    ,0011"))
         Dim raised As New List(Of Integer), header As String = ""
         Call New ProgramRun().OnScreen(
             Sub(f)
@@ -95,6 +95,7 @@ Public Class ConditionScreenTests
         Assert.Equal({4}, raised)
         Assert.Equal(4, gintRbnFlag2)
         Assert.Contains("期間指定      ４半期", header)
+        Assert.Contains("自由選択", header)                             'store flag 11: free selection, as 10
         File.Delete(ProgramRun.DefinitionFile)
     End Sub
 
