@@ -1909,6 +1909,10 @@ Public Class mFrmSK5018
                 End If
             End If
             .gPara基本(1).blnWhereFlag = True
+            '-- テンダー種別は帳票・ＣＳＶに出す２～５のみ（１だけの日は該当データなし）--
+            .gPara基本(C_担当者T).blnWhereFlag = True
+            .gPara基本(C_担当者T).lngFrom = 2
+            .gPara基本(C_担当者T).lngTo = 5
 
             ' ----------------------
             '   ソート設定

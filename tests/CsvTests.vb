@@ -31,7 +31,7 @@ Public Class CsvTests
         Directory.CreateDirectory(dir)
         Dim footers As New List(Of String)
         Dim run As New ProgramRun()
-        run.OnScreen(Sub(f) f.txt日付From.Text = "2026/11/30").Key(8).
+        run.OnScreen(Sub(f) f.txt日付From.Text = "2026/12/03").Key(8).                'cash sales only: no tender of kinds 2-5
             OnScreen(Sub(f) f.txt日付From.Text = "2026/12/01").Key(8).SaveAs(Nothing).OnScreen(Sub(f) footers.Add(f.CntFP.mcntFPstrMsg)).
             Key(8).SaveAs(Path.Combine(dir, "tender.txt")).OnScreen(Sub(f) footers.Add(f.CntFP.mcntFPstrMsg)).Key(1).Run()
         Assert.Equal({ProgramRun.Message(15)}, run.Messages)

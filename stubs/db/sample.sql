@@ -16,7 +16,8 @@ INSERT INTO TENDER VALUES
  (1, 2, 20261201, 2, 2, 6, 30000), (1, 2, 20261201, 2, 1, 3, 9000),
  (1, 2, 20261201, 5, 1, 8, 5600),
  (1, 3, 20261202, 2, 1, 1, 1200),
- (1, 1, 20261202, 2, 1, 4, 12000);
+ (1, 1, 20261202, 2, 1, 4, 12000),
+ (1, 1, 20261203, 1, 0, 50, 150000);
 -- today's sales, so that a first try with the screen's initial date shows data
 INSERT INTO TENDER SELECT 1, T.TENPO, CAST(TO_CHAR(CURRENT_DATE, 'YYYYMMDD') AS INTEGER), T.DKUBN, T.DATA3, T.KOSU, T.URKEI
   FROM (VALUES (1, 2, 1, 3, 12000), (1, 5, 2, 2, 1500), (3, 2, 2, 1, 8000)) AS T (TENPO, DKUBN, DATA3, KOSU, URKEI);
