@@ -273,6 +273,7 @@ Public Class Frmプリント範囲
         If str = "" Then Exit Sub
         If IsNumeric(str) AndAlso gobjTanto.fnc担当者_get(CLng(str)) Then
             glngIni担当者 = CLng(str)
+            modSK5018.glngIni担当者 = glngIni担当者        '担当Level と揃えて保存する（F1 以外で閉じても）
             gintIni担当Level = gobjTanto.mintLevel
             CntHP.mcntHP_NAME(8) = Format(glngIni担当者, "00000")
             CntHP.mcntHP_Disp()

@@ -52,12 +52,14 @@ Public Class ConditionScreenTests
     End Sub
 
     <Fact>
-    Public Sub OperatorChangeIsCheckedInTheStaffMasterAndKeptAfterF1()
+    Public Sub OperatorChangeIsCheckedInTheStaffMasterAndKeptForTheNextStart()
         Dim seen As New List(Of String)
         Call New ProgramRun().OnScreen(Sub(f) PressKey(f, Keys.F1 Or Keys.Shift)).Answer("77").OnScreen(Sub(f) seen.Add(f.CntHP.mcntHP_NAME(8) & " " & f.CntFP.mcntFPstrMsg)).
             Key(13).Answer("25").OnScreen(Sub(f) seen.Add(f.CntHP.mcntHP_NAME(8) & " " & f.CntFP.mcntFPstrMsg & " " & gintIni担当Level)).Key(1).Run()
+        Call New ProgramRun(keepSettings:=True).OnScreen(Sub(f) seen.Add(f.CntHP.mcntHP_NAME(8) & " " & gintIni担当Level)).
+            Key(13).Answer("1").OnScreen(Sub(f) f.Close()).Run()                'closed by its window, not F1
         Call New ProgramRun(keepSettings:=True).OnScreen(Sub(f) seen.Add(f.CntHP.mcntHP_NAME(8) & " " & gintIni担当Level)).Key(1).Run()
-        Assert.Equal({"00001 " & ProgramRun.Message(87), "00025 佐藤　花子 3", "00025 3"}, seen)
+        Assert.Equal({"00001 " & ProgramRun.Message(87), "00025 佐藤　花子 3", "00025 3", "00001 9"}, seen)
     End Sub
 
     <Fact>
