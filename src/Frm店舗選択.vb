@@ -37,6 +37,8 @@ Public Class Frm店舗選択
     End Sub
 
     Private Sub Frm店舗選択_VisibleChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.VisibleChanged
+        '-- Mono の ShowDialog は前回の結果（OK）を残すので、表示のたびに戻す（ウィンドウで閉じたら選択は変えない）--
+        If Me.Visible Then Me.DialogResult = DialogResult.None
         For i As Integer = 0 To mintTenpo_Max - 1
             clbTenpo.SetItemChecked(i, mudtTENPO_SET(i).blnTSEL)
         Next

@@ -75,6 +75,10 @@ Public Class ConditionScreenTests
                 Assert.Equal(3, d.clbTenpo.CheckedItems.Count)         'all stores ticked at first
                 d.clbTenpo.SetItemChecked(0, False)
                 d.btnOK.PerformClick()
+            End Sub).OnScreen(Sub(f) f.btn店舗選択.PerformClick()).OnDialog(Of Frm店舗選択)(
+            Sub(d)
+                d.clbTenpo.SetItemChecked(0, True)
+                d.Close()                                               'closed by its window: the choice stays
             End Sub).Key(8).SaveAs(csv).Key(1).Run()
         Dim stores = File.ReadAllLines(csv, Text.Encoding.GetEncoding("Shift_JIS")).Skip(3).Select(Function(l) l.Split(","c)(0)).Distinct()
         Assert.Equal({"2"}, stores)
