@@ -11,11 +11,15 @@ Namespace NnsTextBox
         Protected Overrides Sub OnTextChanged(ByVal e As EventArgs)
             If MaxByte > 0 AndAlso Shift_JIS.GetByteCount(Me.Text) > MaxByte Then
                 Dim str As String = Me.Text
+                Dim intPos As Integer = Me.SelectionStart
                 Do While Shift_JIS.GetByteCount(str) > MaxByte
-                    str = str.Substring(0, str.Length - 1)
+                    '-- 入力した文字（カーソルの前）を削る。カーソルが先頭なら末尾から --
+                    If intPos = 0 Then intPos = str.Length
+                    intPos -= 1
+                    str = str.Remove(intPos, 1)
                 Loop
                 Me.Text = str
-                Me.SelectionStart = str.Length
+                Me.SelectionStart = intPos
                 Exit Sub
             End If
             MyBase.OnTextChanged(e)

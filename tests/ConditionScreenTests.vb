@@ -19,6 +19,9 @@ Public Class ConditionScreenTests
             Sub(f)
                 f.ActiveControl = f.txt日付From
                 seen.Add(Footer(f))                                 'guide text
+                f.txt日付From.SelectionStart = 8
+                f.txt日付From.SelectedText = "05"                   'typed into a full box: refused, not cut from its end
+                seen.Add(f.txt日付From.Text)
                 enter(f, f.txt日付From, "2026/02/30")
                 enter(f, f.txt日付From, "2026/12/01")
                 enter(f, f.txt店舗From, "-1")
@@ -32,7 +35,7 @@ Public Class ConditionScreenTests
             End Sub).Key(5).OnScreen(Sub(f) seen.Add(Footer(f))).Key(1).Run()
 
         Dim m = Function(n As Integer) ProgramRun.Message(n)
-        Assert.Equal({"日付を設定してください。", m(12) & "[ERR]", "", m(11) & "[ERR]", "", m(13) & "[ERR]", m(17) & "[ERR]", "", m(17)}, seen)
+        Assert.Equal({"日付を設定してください。", Format(Now, "yyyy/MM/dd"), m(12) & "[ERR]", "", m(11) & "[ERR]", "", m(13) & "[ERR]", m(17) & "[ERR]", "", m(17)}, seen)
         File.Delete(ProgramRun.DefinitionFile)
     End Sub
 
