@@ -1042,12 +1042,12 @@ Public Class mFrmSK5018
 
 
         With gobjCommDB
-            If .FncGET_MSG(C_委託T, C_委託T) = True Then
+            If .FncGET_MSG(26, 26) = True Then
                 gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
             End If
         End With
 
-        gFrmプリント範囲.CntFP.cntsubFP_Disp(C_F印刷)
+        gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
 
         gobjCommDB.mstrCSV_Write_Title = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "ＣＳＶ書出し"     'コメントとなるタイトル
         If gintIniCSV_WRITE_Last = 1 Then
@@ -1068,28 +1068,28 @@ Public Class mFrmSK5018
                 If fncCSV_Write_Head() Then
                     If fncCSV_Write_Item() Then
                         With gobjCommDB
-                            If .FncGET_MSG(C_レポートF, C_レポートF) = True Then
+                            If .FncGET_MSG(27, 27) = True Then
                                 gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                             End If
                         End With
-                        gFrmプリント範囲.CntFP.cntsubFP_Disp(C_F印刷)
+                        gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
                         gstrIniCSV_WRITE_PATHLast = gobjCommDB.mstrCSV_Write_Path
                     End If
                 End If
 
             Case 1
                 With gobjCommDB
-                    If .FncGET_MSG(C_担当者F, C_担当者F) = True Then
+                    If .FncGET_MSG(21, 21) = True Then
                         gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                     End If
-                    gFrmプリント範囲.CntFP.cntsubFP_Disp(C_F印刷)
+                    gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
                 End With
             Case 2
                 With gobjCommDB
-                    If .FncGET_MSG(C_担当者T, C_担当者T) = True Then
+                    If .FncGET_MSG(22, 22) = True Then
                         gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                     End If
-                    gFrmプリント範囲.CntFP.cntsubFP_Disp(C_F印刷)
+                    gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
                 End With
             Case Else
                 With gobjCommDB
@@ -1097,7 +1097,7 @@ Public Class mFrmSK5018
                         gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                     End If
 
-                    gFrmプリント範囲.CntFP.cntsubFP_Disp(C_F印刷)
+                    gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
                 End With
         End Select
     End Sub
@@ -1745,7 +1745,7 @@ Public Class mFrmSK5018
             .CntFP.cntsubFP_Disp(6)
 
             .CntFP.mcntFPstrMsg = ""
-            .CntFP.cntsubFP_Disp(C_F印刷)
+            .CntFP.cntsubFP_Disp(5)
 
             Select Case e       'F キー
                 Case C_F設定
@@ -1780,12 +1780,12 @@ Public Class mFrmSK5018
                         Call subプリント実行処理()
                         If mdecRec_Cnt > 0 Then
                             With gobjCommDB
-                                If .FncGET_MSG(C_レポートT, C_レポートT) = True Then
+                                If .FncGET_MSG(28, 28) = True Then
                                     gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                                 End If
                             End With
 
-                            gFrmプリント範囲.CntFP.cntsubFP_Disp(C_F印刷)
+                            gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
                             intFILE_Status = subPDFFile_Out()
                             If intFILE_Status = 0 Then
                                 gintPrintType = 3
@@ -1796,7 +1796,7 @@ Public Class mFrmSK5018
                             With gobjCommDB
                                 gFrmプリント範囲.CntFP.mcntFPstrMsg = ""
                             End With
-                            .CntFP.cntsubFP_Disp(C_F印刷)
+                            .CntFP.cntsubFP_Disp(5)
                         End If
                     End If
 
@@ -1807,7 +1807,7 @@ Public Class mFrmSK5018
                             Call subＣＳＶ書出処理()
                         Else
                             .CntFP.mcntFPstrMsg = ""
-                            .CntFP.cntsubFP_Disp(C_F印刷)
+                            .CntFP.cntsubFP_Disp(5)
                         End If
                     End If
             End Select
@@ -1828,7 +1828,7 @@ Public Class mFrmSK5018
                         gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                     End If
                 End With
-                .CntFP.cntsubFP_Disp(C_F印刷)
+                .CntFP.cntsubFP_Disp(5)
                 fnc実行条件チェック = False
                 Exit Function
             End If
@@ -1838,7 +1838,7 @@ Public Class mFrmSK5018
                         gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                     End If
                 End With
-                .CntFP.cntsubFP_Disp(C_F印刷)
+                .CntFP.cntsubFP_Disp(5)
                 fnc実行条件チェック = False
                 Exit Function
             End If
@@ -1969,32 +1969,32 @@ Public Class mFrmSK5018
         Select Case intStatus
             Case 0
                 With gobjCommDB
-                    If .FncGET_MSG(C_レジF, C_レジF) = True Then
+                    If .FncGET_MSG(29, 29) = True Then
                         gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                     End If
 
                 End With
-                gFrmプリント範囲.CntFP.cntsubFP_Disp(C_F印刷)
+                gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
             Case 1
                 With gobjCommDB
-                    If .FncGET_MSG(C_担当者F, C_担当者F) = True Then
+                    If .FncGET_MSG(21, 21) = True Then
                         gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                     End If
-                    gFrmプリント範囲.CntFP.cntsubFP_Disp(C_F印刷)
+                    gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
                 End With
             Case 2
                 With gobjCommDB
-                    If .FncGET_MSG(C_クラスF, C_クラスF) = True Then
+                    If .FncGET_MSG(23, 23) = True Then
                         gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                     End If
-                    gFrmプリント範囲.CntFP.cntsubFP_Disp(C_F印刷)
+                    gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
                 End With
             Case Else
                 With gobjCommDB
                     If .FncGET_MSG(20, 20) = True Then
                         gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                     End If
-                    gFrmプリント範囲.CntFP.cntsubFP_Disp(C_F印刷)
+                    gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
                 End With
         End Select
         '-- End
@@ -2026,12 +2026,12 @@ Public Class mFrmSK5018
             .CntFP.cntsubFP_Disp(6)
 
             With gobjCommDB
-                If .FncGET_MSG(C_季節F, C_季節F) = True Then
+                If .FncGET_MSG(37, 37) = True Then
                     gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
                 End If
 
             End With    'gobjCommDB
-            gFrmプリント範囲.CntFP.cntsubFP_Disp(C_F印刷)
+            gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
 
 
 
@@ -2132,7 +2132,7 @@ Public Class mFrmSK5018
 
 
             .CntFP.mcntFPstrMsg = ""
-            .CntFP.cntsubFP_Disp(C_F印刷)
+            .CntFP.cntsubFP_Disp(5)
 
             If mdecRec_Cnt = 0 Then
                 With gobjCommDB
