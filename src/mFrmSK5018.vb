@@ -1126,10 +1126,10 @@ Public Class mFrmSK5018
         Dim strBuff As String
 
         strBuff = "店舗,店舗名称,"
-        strBuff = strBuff & "," & gFncその他名称取得(C_店舗F, 0) & ",売上回数,売上金額"
-        strBuff = strBuff & ",," & gFncその他名称取得(C_カラーF, 0) & ",売上回数,売上金額"
-        strBuff = strBuff & ",," & gFncその他名称取得(C_カラーT, 0) & ",売上回数,売上金額"
-        strBuff = strBuff & ",," & gFncその他名称取得(C_サイズF, 0) & ",売上回数,売上金額"
+        strBuff = strBuff & "," & gFncその他名称取得(1, 0) & ",売上回数,売上金額"
+        strBuff = strBuff & ",," & gFncその他名称取得(33, 0) & ",売上回数,売上金額"
+        strBuff = strBuff & ",," & gFncその他名称取得(34, 0) & ",売上回数,売上金額"
+        strBuff = strBuff & ",," & gFncその他名称取得(35, 0) & ",売上回数,売上金額"
         If gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strBuff) = True Then
             fncCSV_Write_Title = True
         Else
@@ -1456,7 +1456,7 @@ Public Class mFrmSK5018
         objNewRow.Item("TENDER") = gItemData.intTender
         objNewRow.Item("CREDIT") = gItemData.intCredit
 
-        rowFind(0) = C_店舗F
+        rowFind(0) = 1
         rowFind(1) = gItemData.intCredit
 
         Dim rowSname As DataRow = gdtbSname.Rows.Find(rowFind)
@@ -1540,7 +1540,7 @@ Public Class mFrmSK5018
         objNewRow.Item("TENDER") = gItemData.intTender
         objNewRow.Item("CREDIT") = gItemData.intCredit
 
-        rowFind(0) = C_カラーF
+        rowFind(0) = 33
         rowFind(1) = gItemData.intCredit
 
         Dim rowSname As DataRow = gdtbSname.Rows.Find(rowFind)
@@ -1624,7 +1624,7 @@ Public Class mFrmSK5018
         objNewRow.Item("TENDER") = gItemData.intTender
         objNewRow.Item("CREDIT") = gItemData.intCredit
 
-        rowFind(0) = C_カラーT
+        rowFind(0) = 34
         rowFind(1) = gItemData.intCredit
 
         Dim rowSname As DataRow = gdtbSname.Rows.Find(rowFind)
@@ -1708,7 +1708,7 @@ Public Class mFrmSK5018
         objNewRow.Item("TENDER") = gItemData.intTender
         objNewRow.Item("CREDIT") = gItemData.intCredit
 
-        rowFind(0) = C_サイズF
+        rowFind(0) = 35
         rowFind(1) = gItemData.intCredit
 
         Dim rowSname As DataRow = gdtbSname.Rows.Find(rowFind)
