@@ -414,7 +414,7 @@ Public Class mFrmSK5018
             .CntFP.mcntFPcolFColor(C_F設定) = Color.Black
 
             Dim i As Integer
-            For i = 1 To C_クラスT
+            For i = 1 To 24
                 .Fkey(i) = .CntFP.mcntFPintF_FUNC(i)
             Next
             .CntFP.cntsubFP_Disp(1)
@@ -1874,8 +1874,8 @@ Public Class mFrmSK5018
             '   ソート指定Ｍ
             ' ----------------------
             gFrm集計合計.gPara基本(3).intGroup = 0
-            gFrm集計合計.gPara基本(C_担当者T).intGroup = 1
-            gFrm集計合計.gPara基本(C_クラスF).intGroup = 2
+            gFrm集計合計.gPara基本(22).intGroup = 1
+            gFrm集計合計.gPara基本(23).intGroup = 2
 
             ' ----------------------
             '   取得項目指定
@@ -1910,16 +1910,16 @@ Public Class mFrmSK5018
             End If
             .gPara基本(1).blnWhereFlag = True
             '-- テンダー種別は帳票・ＣＳＶに出す２～５のみ（１だけの日は該当データなし）--
-            .gPara基本(C_担当者T).blnWhereFlag = True
-            .gPara基本(C_担当者T).lngFrom = 2
-            .gPara基本(C_担当者T).lngTo = 5
+            .gPara基本(22).blnWhereFlag = True
+            .gPara基本(22).lngFrom = 2
+            .gPara基本(22).lngTo = 5
 
             ' ----------------------
             '   ソート設定
             ' ----------------------
-            .gParaソート(C_ヘッダー1).blnSort_Flag = True
-            .gParaソート(C_ヘッダー1).strSort_Name = "GTENPO"
-            .gParaソート(C_ヘッダー1).intSort_Type = C_基本
+            .gParaソート(1).blnSort_Flag = True
+            .gParaソート(1).strSort_Name = "GTENPO"
+            .gParaソート(1).intSort_Type = C_基本
 
         End With
 
