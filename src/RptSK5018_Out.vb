@@ -12,8 +12,6 @@ Public Class RptSK5018_Out
 #Region " 定数宣言 "
     ''' <summary>
     ''' These values are the item positions 1 to 20 in gFrmプリント範囲.gudt項目Data walked by Sub検索条件格納.
-    ''' C_店舗, C_得意先 and C_担当者 are also compared with mintFlag, and several are reused as control indexes in
-    ''' InitializeReport.
     ''' </summary>
     Private Const C_店舗 As Integer = 1
     Private Const C_年月 As Integer = 2
@@ -96,20 +94,17 @@ Public Class RptSK5018_Out
         Me.lblH5 = DirectCast(Me.GrpHead.Controls(7), DataDynamics.ActiveReports.Label)
         Me.lblH6 = DirectCast(Me.GrpHead.Controls(8), DataDynamics.ActiveReports.Label)
         Me.lblH7 = DirectCast(Me.GrpHead.Controls(9), DataDynamics.ActiveReports.Label)
-        ' C_得意先 to C_年月日 are used here only for their values 10 to 20, carrying on from the plain
-        ' indexes 0 to 9. Changing any of those constants would bind a different header control,
-        ' so they must keep step with the control order in the layout file.
-        Me.lblH8 = DirectCast(Me.GrpHead.Controls(C_得意先), DataDynamics.ActiveReports.Label)
-        Me.lblH9 = DirectCast(Me.GrpHead.Controls(C_担当者), DataDynamics.ActiveReports.Label)
-        Me.lblH10 = DirectCast(Me.GrpHead.Controls(C_クラス), DataDynamics.ActiveReports.Label)
-        Me.lblH11 = DirectCast(Me.GrpHead.Controls(C_委託), DataDynamics.ActiveReports.Label)
-        Me.lblH12 = DirectCast(Me.GrpHead.Controls(C_レポート), DataDynamics.ActiveReports.Label)
-        Me.lblH13 = DirectCast(Me.GrpHead.Controls(C_レジ), DataDynamics.ActiveReports.Label)
-        Me.lblH14 = DirectCast(Me.GrpHead.Controls(C_品番), DataDynamics.ActiveReports.Label)
-        Me.lblH3 = DirectCast(Me.GrpHead.Controls(C_カラー), DataDynamics.ActiveReports.Label)
-        Me.lblH2 = DirectCast(Me.GrpHead.Controls(C_サイズ), DataDynamics.ActiveReports.Label)
-        Me.lblH1 = DirectCast(Me.GrpHead.Controls(C_季節), DataDynamics.ActiveReports.Label)
-        Me.txtHead = DirectCast(Me.GrpHead.Controls(C_年月日), DataDynamics.ActiveReports.TextBox)
+        Me.lblH8 = DirectCast(Me.GrpHead.Controls(10), DataDynamics.ActiveReports.Label)
+        Me.lblH9 = DirectCast(Me.GrpHead.Controls(11), DataDynamics.ActiveReports.Label)
+        Me.lblH10 = DirectCast(Me.GrpHead.Controls(12), DataDynamics.ActiveReports.Label)
+        Me.lblH11 = DirectCast(Me.GrpHead.Controls(13), DataDynamics.ActiveReports.Label)
+        Me.lblH12 = DirectCast(Me.GrpHead.Controls(14), DataDynamics.ActiveReports.Label)
+        Me.lblH13 = DirectCast(Me.GrpHead.Controls(15), DataDynamics.ActiveReports.Label)
+        Me.lblH14 = DirectCast(Me.GrpHead.Controls(16), DataDynamics.ActiveReports.Label)
+        Me.lblH3 = DirectCast(Me.GrpHead.Controls(17), DataDynamics.ActiveReports.Label)
+        Me.lblH2 = DirectCast(Me.GrpHead.Controls(18), DataDynamics.ActiveReports.Label)
+        Me.lblH1 = DirectCast(Me.GrpHead.Controls(19), DataDynamics.ActiveReports.Label)
+        Me.txtHead = DirectCast(Me.GrpHead.Controls(20), DataDynamics.ActiveReports.TextBox)
         Me.lblDATE = DirectCast(Me.GrpHead.Controls(21), DataDynamics.ActiveReports.Label)
         Me.Label1 = DirectCast(Me.GrpHead.Controls(22), DataDynamics.ActiveReports.Label)
         Me.Label3 = DirectCast(Me.GrpHead.Controls(23), DataDynamics.ActiveReports.Label)
@@ -191,16 +186,14 @@ Public Class RptSK5018_Out
         Me.txtTENDER3_KIN = DirectCast(Me.Detail.Controls(8), DataDynamics.ActiveReports.TextBox)
 
         Me.txtCD4 = DirectCast(Me.Detail.Controls(9), DataDynamics.ActiveReports.TextBox)
-        ' As in the header, these constants stand only for Detail control positions 10 to 16.
-        ' Their names have no bearing on which text box is bound.
-        Me.txtTENDER4_KAI = DirectCast(Me.Detail.Controls(C_得意先), DataDynamics.ActiveReports.TextBox)
-        Me.txtNM4 = DirectCast(Me.Detail.Controls(C_担当者), DataDynamics.ActiveReports.TextBox)
-        Me.txtTENDER4_KIN = DirectCast(Me.Detail.Controls(C_クラス), DataDynamics.ActiveReports.TextBox)
+        Me.txtTENDER4_KAI = DirectCast(Me.Detail.Controls(10), DataDynamics.ActiveReports.TextBox)
+        Me.txtNM4 = DirectCast(Me.Detail.Controls(11), DataDynamics.ActiveReports.TextBox)
+        Me.txtTENDER4_KIN = DirectCast(Me.Detail.Controls(12), DataDynamics.ActiveReports.TextBox)
 
-        Me.txtCD5 = DirectCast(Me.Detail.Controls(C_委託), DataDynamics.ActiveReports.TextBox)
-        Me.txtTENDER5_KAI = DirectCast(Me.Detail.Controls(C_レポート), DataDynamics.ActiveReports.TextBox)
-        Me.txtNM5 = DirectCast(Me.Detail.Controls(C_レジ), DataDynamics.ActiveReports.TextBox)
-        Me.txtTENDER5_KIN = DirectCast(Me.Detail.Controls(C_品番), DataDynamics.ActiveReports.TextBox)
+        Me.txtCD5 = DirectCast(Me.Detail.Controls(13), DataDynamics.ActiveReports.TextBox)
+        Me.txtTENDER5_KAI = DirectCast(Me.Detail.Controls(14), DataDynamics.ActiveReports.TextBox)
+        Me.txtNM5 = DirectCast(Me.Detail.Controls(15), DataDynamics.ActiveReports.TextBox)
+        Me.txtTENDER5_KIN = DirectCast(Me.Detail.Controls(16), DataDynamics.ActiveReports.TextBox)
 
 
         Me.txtTENPO_TENDER5_KIN = DirectCast(Me.GrpFTENPO.Controls(0), DataDynamics.ActiveReports.TextBox)
@@ -235,8 +228,7 @@ Public Class RptSK5018_Out
         Me.txtTOTAL_D_KINGAKU = DirectCast(Me.ReportFooter.Controls(7), DataDynamics.ActiveReports.TextBox)
         Me.txtTOTAL_D_KOSU = DirectCast(Me.ReportFooter.Controls(8), DataDynamics.ActiveReports.TextBox)
         Me.Label7 = DirectCast(Me.ReportFooter.Controls(9), DataDynamics.ActiveReports.Label)
-        ' Position 10 of the report footer, taken through C_得意先.
-        Me.Line4 = DirectCast(Me.ReportFooter.Controls(C_得意先), DataDynamics.ActiveReports.Line)
+        Me.Line4 = DirectCast(Me.ReportFooter.Controls(10), DataDynamics.ActiveReports.Line)
     End Sub
 
 #End Region
