@@ -783,7 +783,7 @@ Public Class RptSK5018_Out
                 Select Case intI
                     Case 1
                         '店舗
-                        If .mintFlag = C_店舗 Then
+                        If .mintFlag = 1 Then
                             intJ = intJ + 1
                             drw = dtbTitle.NewRow
 
@@ -799,7 +799,7 @@ Public Class RptSK5018_Out
                             dtbTitle.Rows.Add(drw)
                         End If
                         '得意先
-                        If .mintFlag = C_得意先 Or .mintFlag = C_担当者 Then
+                        If .mintFlag = 10 Or .mintFlag = 11 Then
                             intJ = intJ + 1
                             drw = dtbTitle.NewRow
 
@@ -892,7 +892,7 @@ Public Class RptSK5018_Out
                             dtbTitle.Rows.Add(drw)
                         End If
                         '得意先
-                        If .mintFlag = C_得意先 Or .mintFlag = C_担当者 Then
+                        If .mintFlag = 10 Or .mintFlag = 11 Then
                             intJ = intJ + 1
                             drw = dtbTitle.NewRow
 
@@ -921,7 +921,7 @@ Public Class RptSK5018_Out
                         End If
 
                         '得意先
-                        If .mintFlag = C_得意先 Or .mintFlag = C_担当者 Then
+                        If .mintFlag = 10 Or .mintFlag = 11 Then
                             intJ = intJ + 1
                             drw = dtbTitle.NewRow
 
@@ -950,7 +950,7 @@ Public Class RptSK5018_Out
                         End If
 
                         '得意先
-                        If .mintFlag = C_得意先 Or .mintFlag = C_担当者 Then
+                        If .mintFlag = 10 Or .mintFlag = 11 Then
                             intJ = intJ + 1
                             drw = dtbTitle.NewRow
 
@@ -1127,7 +1127,7 @@ Public Class RptSK5018_Out
                             dtbTitle.Rows.Add(drw)
                         End If
                         '得意先
-                        If .mintFlag = C_得意先 Or .mintFlag = C_担当者 Then
+                        If .mintFlag = 10 Or .mintFlag = 11 Then
                             intJ = intJ + 1
                             drw = dtbTitle.NewRow
 
