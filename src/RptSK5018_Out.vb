@@ -792,8 +792,8 @@ Public Class RptSK5018_Out
                             drw("NAME") = Replace(.mstrName, "*", "")
                             ' The From and To texts are copied as typed in the form, without
                             ' formatting.
-                            drw("FROM") = CType(gFrmプリント範囲.txt店舗From, TextBox).Text
-                            drw("TO") = CType(gFrmプリント範囲.txt店舗To, TextBox).Text
+                            drw("FROM") = gFrmプリント範囲.txt店舗From.Text
+                            drw("TO") = gFrmプリント範囲.txt店舗To.Text
                             drw("TOFLAG") = .mintToTxtFlag
 
                             dtbTitle.Rows.Add(drw)
@@ -825,8 +825,8 @@ Public Class RptSK5018_Out
 
                             drw("POSY") = .mintPosY
                             drw("NAME") = Replace(.mstrName, "*", "")
-                            drw("FROM") = CType(gFrmプリント範囲.txt年月From, TextBox).Text
-                            drw("TO") = CType(gFrmプリント範囲.txt年月To, TextBox).Text
+                            drw("FROM") = gFrmプリント範囲.txt年月From.Text
+                            drw("TO") = gFrmプリント範囲.txt年月To.Text
                             drw("TOFLAG") = .mintToTxtFlag
 
                             dtbTitle.Rows.Add(drw)
@@ -840,8 +840,8 @@ Public Class RptSK5018_Out
 
                             drw("POSY") = .mintPosY
                             drw("NAME") = Replace(.mstrName, "*", "")
-                            drw("FROM") = CType(gFrmプリント範囲.txt日付From, TextBox).Text
-                            drw("TO") = CType(gFrmプリント範囲.txt日付To, TextBox).Text
+                            drw("FROM") = gFrmプリント範囲.txt日付From.Text
+                            drw("TO") = gFrmプリント範囲.txt日付To.Text
                             drw("TOFLAG") = .mintToTxtFlag
 
                             dtbTitle.Rows.Add(drw)
@@ -855,8 +855,8 @@ Public Class RptSK5018_Out
 
                             drw("POSY") = .mintPosY
                             drw("NAME") = Replace(.mstrName, "*", "")
-                            drw("FROM") = CType(gFrmプリント範囲.txt大分類From, TextBox).Text
-                            drw("TO") = CType(gFrmプリント範囲.txt大分類To, TextBox).Text
+                            drw("FROM") = gFrmプリント範囲.txt大分類From.Text
+                            drw("TO") = gFrmプリント範囲.txt大分類To.Text
                             drw("TOFLAG") = .mintToTxtFlag
 
                             dtbTitle.Rows.Add(drw)
@@ -870,8 +870,8 @@ Public Class RptSK5018_Out
 
                             drw("POSY") = .mintPosY
                             drw("NAME") = Replace(.mstrName, "*", "")
-                            drw("FROM") = CType(gFrmプリント範囲.txt分類From, TextBox).Text
-                            drw("TO") = CType(gFrmプリント範囲.txt分類To, TextBox).Text
+                            drw("FROM") = gFrmプリント範囲.txt分類From.Text
+                            drw("TO") = gFrmプリント範囲.txt分類To.Text
                             drw("TOFLAG") = .mintToTxtFlag
 
                             dtbTitle.Rows.Add(drw)
@@ -885,8 +885,8 @@ Public Class RptSK5018_Out
 
                             drw("POSY") = .mintPosY
                             drw("NAME") = Replace(.mstrName, "*", "")
-                            drw("FROM") = CType(gFrmプリント範囲.txt部門From, TextBox).Text
-                            drw("TO") = CType(gFrmプリント範囲.txt部門To, TextBox).Text
+                            drw("FROM") = gFrmプリント範囲.txt部門From.Text
+                            drw("TO") = gFrmプリント範囲.txt部門To.Text
                             drw("TOFLAG") = .mintToTxtFlag
 
                             dtbTitle.Rows.Add(drw)
@@ -913,8 +913,8 @@ Public Class RptSK5018_Out
 
                             drw("POSY") = .mintPosY
                             drw("NAME") = Replace(.mstrName, "*", "")
-                            drw("FROM") = CType(gFrmプリント範囲.txt仕入先From, TextBox).Text
-                            drw("TO") = CType(gFrmプリント範囲.txt仕入先To, TextBox).Text
+                            drw("FROM") = gFrmプリント範囲.txt仕入先From.Text
+                            drw("TO") = gFrmプリント範囲.txt仕入先To.Text
                             drw("TOFLAG") = .mintToTxtFlag
 
                             dtbTitle.Rows.Add(drw)
@@ -942,8 +942,8 @@ Public Class RptSK5018_Out
 
                             drw("POSY") = .mintPosY
                             drw("NAME") = Replace(.mstrName, "*", "")
-                            drw("FROM") = CType(gFrmプリント範囲.txtメーカーFrom, TextBox).Text
-                            drw("TO") = CType(gFrmプリント範囲.txtメーカーTo, TextBox).Text
+                            drw("FROM") = gFrmプリント範囲.txtメーカーFrom.Text
+                            drw("TO") = gFrmプリント範囲.txtメーカーTo.Text
                             drw("TOFLAG") = .mintToTxtFlag
 
                             dtbTitle.Rows.Add(drw)
@@ -971,8 +971,8 @@ Public Class RptSK5018_Out
 
                             drw("POSY") = .mintPosY
                             drw("NAME") = Replace(.mstrName, "*", "")
-                            drw("FROM") = CType(gFrmプリント範囲.txt商品From, TextBox).Text
-                            drw("TO") = CType(gFrmプリント範囲.txt商品To, TextBox).Text
+                            drw("FROM") = gFrmプリント範囲.txt商品From.Text
+                            drw("TO") = gFrmプリント範囲.txt商品To.Text
                             drw("TOFLAG") = .mintToTxtFlag
 
                             dtbTitle.Rows.Add(drw)
@@ -986,8 +986,8 @@ Public Class RptSK5018_Out
 
                             drw("POSY") = .mintPosY
                             drw("NAME") = Replace(.mstrName, "*", "")
-                            drw("FROM") = CType(gFrmプリント範囲.txt得意先From, TextBox).Text
-                            drw("TO") = CType(gFrmプリント範囲.txt得意先To, TextBox).Text
+                            drw("FROM") = gFrmプリント範囲.txt得意先From.Text
+                            drw("TO") = gFrmプリント範囲.txt得意先To.Text
                             drw("TOFLAG") = .mintToTxtFlag
 
                             dtbTitle.Rows.Add(drw)
@@ -1001,8 +1001,8 @@ Public Class RptSK5018_Out
 
                             drw("POSY") = .mintPosY
                             drw("NAME") = Replace(.mstrName, "*", "")
-                            drw("FROM") = CType(gFrmプリント範囲.txt担当者From, TextBox).Text
-                            drw("TO") = CType(gFrmプリント範囲.txt担当者To, TextBox).Text
+                            drw("FROM") = gFrmプリント範囲.txt担当者From.Text
+                            drw("TO") = gFrmプリント範囲.txt担当者To.Text
                             drw("TOFLAG") = .mintToTxtFlag
 
                             dtbTitle.Rows.Add(drw)
@@ -1016,8 +1016,8 @@ Public Class RptSK5018_Out
 
                             drw("POSY") = .mintPosY
                             drw("NAME") = Replace(.mstrName, "*", "")
-                            drw("FROM") = CType(gFrmプリント範囲.txtクラスFrom, TextBox).Text
-                            drw("TO") = CType(gFrmプリント範囲.txtクラスTo, TextBox).Text
+                            drw("FROM") = gFrmプリント範囲.txtクラスFrom.Text
+                            drw("TO") = gFrmプリント範囲.txtクラスTo.Text
                             drw("TOFLAG") = .mintToTxtFlag
 
                             dtbTitle.Rows.Add(drw)
@@ -1031,8 +1031,8 @@ Public Class RptSK5018_Out
 
                             drw("POSY") = .mintPosY
                             drw("NAME") = Replace(.mstrName, "*", "")
-                            drw("FROM") = CType(gFrmプリント範囲.txt委託From, TextBox).Text
-                            drw("TO") = CType(gFrmプリント範囲.txt委託To, TextBox).Text
+                            drw("FROM") = gFrmプリント範囲.txt委託From.Text
+                            drw("TO") = gFrmプリント範囲.txt委託To.Text
                             drw("TOFLAG") = .mintToTxtFlag
 
                             dtbTitle.Rows.Add(drw)
@@ -1046,8 +1046,8 @@ Public Class RptSK5018_Out
 
                             drw("POSY") = .mintPosY
                             drw("NAME") = Replace(.mstrName, "*", "")
-                            drw("FROM") = CType(gFrmプリント範囲.txtレポートFrom, TextBox).Text
-                            drw("TO") = CType(gFrmプリント範囲.txtレポートTo, TextBox).Text
+                            drw("FROM") = gFrmプリント範囲.txtレポートFrom.Text
+                            drw("TO") = gFrmプリント範囲.txtレポートTo.Text
                             drw("TOFLAG") = .mintToTxtFlag
 
                             dtbTitle.Rows.Add(drw)
@@ -1061,8 +1061,8 @@ Public Class RptSK5018_Out
 
                             drw("POSY") = .mintPosY
                             drw("NAME") = Replace(.mstrName, "*", "")
-                            drw("FROM") = CType(gFrmプリント範囲.txtレジFrom, TextBox).Text
-                            drw("TO") = CType(gFrmプリント範囲.txtレジTo, TextBox).Text
+                            drw("FROM") = gFrmプリント範囲.txtレジFrom.Text
+                            drw("TO") = gFrmプリント範囲.txtレジTo.Text
                             drw("TOFLAG") = .mintToTxtFlag
 
                             dtbTitle.Rows.Add(drw)
@@ -1076,8 +1076,8 @@ Public Class RptSK5018_Out
 
                             drw("POSY") = .mintPosY
                             drw("NAME") = Replace(.mstrName, "*", "")
-                            drw("FROM") = CType(gFrmプリント範囲.txt品番From, TextBox).Text
-                            drw("TO") = CType(gFrmプリント範囲.txt品番to, TextBox).Text
+                            drw("FROM") = gFrmプリント範囲.txt品番From.Text
+                            drw("TO") = gFrmプリント範囲.txt品番To.Text
                             drw("TOFLAG") = .mintToTxtFlag
 
                             dtbTitle.Rows.Add(drw)
@@ -1090,8 +1090,8 @@ Public Class RptSK5018_Out
 
                             drw("POSY") = .mintPosY
                             drw("NAME") = Replace(.mstrName, "*", "")
-                            drw("FROM") = CType(gFrmプリント範囲.txtカラーFrom, TextBox).Text
-                            drw("TO") = CType(gFrmプリント範囲.txtカラーTo, TextBox).Text
+                            drw("FROM") = gFrmプリント範囲.txtカラーFrom.Text
+                            drw("TO") = gFrmプリント範囲.txtカラーTo.Text
                             drw("TOFLAG") = .mintToTxtFlag
 
                             dtbTitle.Rows.Add(drw)
@@ -1105,8 +1105,8 @@ Public Class RptSK5018_Out
 
                             drw("POSY") = .mintPosY
                             drw("NAME") = Replace(.mstrName, "*", "")
-                            drw("FROM") = CType(gFrmプリント範囲.txtサイズFrom, TextBox).Text
-                            drw("TO") = CType(gFrmプリント範囲.txtサイズTo, TextBox).Text
+                            drw("FROM") = gFrmプリント範囲.txtサイズFrom.Text
+                            drw("TO") = gFrmプリント範囲.txtサイズTo.Text
                             drw("TOFLAG") = .mintToTxtFlag
 
                             dtbTitle.Rows.Add(drw)
@@ -1120,8 +1120,8 @@ Public Class RptSK5018_Out
 
                             drw("POSY") = .mintPosY
                             drw("NAME") = Replace(.mstrName, "*", "")
-                            drw("FROM") = CType(gFrmプリント範囲.txt季節From, TextBox).Text
-                            drw("TO") = CType(gFrmプリント範囲.txt季節To, TextBox).Text
+                            drw("FROM") = gFrmプリント範囲.txt季節From.Text
+                            drw("TO") = gFrmプリント範囲.txt季節To.Text
                             drw("TOFLAG") = .mintToTxtFlag
 
                             dtbTitle.Rows.Add(drw)
@@ -1148,8 +1148,8 @@ Public Class RptSK5018_Out
 
                             drw("POSY") = .mintPosY
                             drw("NAME") = Replace(.mstrName, "*", "")
-                            drw("FROM") = CType(gFrmプリント範囲.txt年月日From, TextBox).Text
-                            drw("TO") = CType(gFrmプリント範囲.txt年月日To, TextBox).Text
+                            drw("FROM") = gFrmプリント範囲.txt年月日From.Text
+                            drw("TO") = gFrmプリント範囲.txt年月日To.Text
                             drw("TOFLAG") = .mintToTxtFlag
 
                             dtbTitle.Rows.Add(drw)
