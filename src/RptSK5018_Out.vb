@@ -481,22 +481,7 @@ Public Class RptSK5018_Out
     ''' unbound fields and advances mintI. EOF = False means a record was supplied; EOF = True ends
     ''' the data.
     ''' </summary>
-    Private Sub RptSK5018_Out2_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
-
-        Dim _TENPOColmsCount As Integer
-        Dim _TENPOAryRC As Integer
-
-        _TENPOColmsCount = gdtbMain.Columns.Count
-
-        Dim colms_counter As Integer
-
-        Dim dtb As DataTable
-
-        Dim row_counter As Integer
-
-        Dim strTENPOAry(1) As Object
-
-        colms_counter = 0
+    Private Sub RptSK5018_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
 
         ' End of data is reached once mintI equals the row count read at construction. With an
         ' empty table the very first call lands here, so no detail or store section prints and

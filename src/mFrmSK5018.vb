@@ -1037,7 +1037,6 @@ Public Class mFrmSK5018
 
 #Region "ＣＳＶ書出処理"
     Private Sub subＣＳＶ書出処理()
-        Dim strName As String
         Dim intREC As Integer
 
 
@@ -1060,7 +1059,6 @@ Public Class mFrmSK5018
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".CSV"     'フィルター名（判定用）
         Call gobjCommDB.pfcCSV_Write_Main()
 
-        strName = gobjCommDB.mstrCSV_Write_File_Name
         intREC = gobjCommDB.mintCSV_Write_Status
 
         Select Case intREC
@@ -1145,13 +1143,8 @@ Public Class mFrmSK5018
 
 #Region "fncCSV_Write_Item"
     Private Function fncCSV_Write_Item() As Boolean
-        Dim i As Integer = gdtbMain.Columns.Count
         Dim objDataRow As DataRow
         Dim intREC As Integer = 0
-
-        Dim varSyukei(0) As Object
-        Dim rowFind(1) As Object
-        Dim obj(1) As Object
 
         gFrmプリント範囲.CntFP.mcntFPintPbar(0) = gdtbMain.Rows.Count
         gFrmプリント範囲.CntFP.mcntFPintPbar(1) = intREC
@@ -1953,7 +1946,6 @@ Public Class mFrmSK5018
 
 #Region "subPDFFile_Out"
     Private Function subPDFFile_Out() As Integer
-        Dim strName As String
         Dim intStatus As Integer
         gobjCommDB.mstrCSV_Write_Title = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "ＰＤＦ書出し"     'コメントとなるタイトル
         gobjCommDB.mstrCSV_Write_Path = gstrIniPDF_PATH
@@ -1962,7 +1954,6 @@ Public Class mFrmSK5018
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".PDF"     'フィルター名（判定用）
         Call gobjCommDB.pfcCSV_Write_Main()
 
-        strName = gobjCommDB.mstrCSV_Write_File_Name
         intStatus = gobjCommDB.mintCSV_Write_Status
 
         ' -- 02/17  --
