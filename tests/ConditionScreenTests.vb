@@ -1,4 +1,4 @@
-''' <summary>The condition screen's own jobs (issue 3).</summary>
+''' <summary>The condition screen's own jobs.</summary>
 Public Class ConditionScreenTests
 
     Private Shared Function Footer(ByVal f As Frmプリント範囲) As String

@@ -1,4 +1,4 @@
-''' <summary>Aggregation and job F8 ＣＳＶ (issue 4).</summary>
+''' <summary>Aggregation and job F8 ＣＳＶ.</summary>
 Public Class CsvTests
 
     Private Shared ReadOnly Sjis As Text.Encoding = Text.Encoding.GetEncoding("Shift_JIS")

@@ -1,4 +1,4 @@
-''' <summary>The report: jobs F5 表示, F6 即印字, F7 ＰＤＦ (issue 5).</summary>
+''' <summary>The report: jobs F5 表示, F6 即印字, F7 ＰＤＦ.</summary>
 Public Class ReportTests
 
     <Fact>

@@ -1,4 +1,4 @@
-''' <summary>Job Shift+F5 設定: the report's printer (issue 6).</summary>
+''' <summary>Job Shift+F5 設定: the report's printer.</summary>
 Public Class SettingsTests
 
     <Fact>

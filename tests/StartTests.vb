@@ -1,4 +1,4 @@
-''' <summary>Job 1: the program starts (issue 2).</summary>
+''' <summary>The program starts.</summary>
 Public Class StartTests
 
     <Fact>
