@@ -766,7 +766,7 @@ Public Class RptSK5018_Out
         For intI = 1 To C_年月日
             With gFrmプリント範囲.gudt項目Data(intI)
                 Select Case intI
-                    Case 1
+                    Case C_店舗
                         '店舗
                         If .mintFlag = 1 Then
                             intJ = intJ + 1
@@ -797,7 +797,7 @@ Public Class RptSK5018_Out
                             dtbTitle.Rows.Add(drw)
                         End If
 
-                    Case 2
+                    Case C_年月
                         ' The year-month condition is listed only when the second radio group is
                         ' set to 6. Otherwise item 2 adds no row, even when its flag is 1.
                         If gintRbnFlag2 <> 6 Then
@@ -817,7 +817,7 @@ Public Class RptSK5018_Out
                             dtbTitle.Rows.Add(drw)
                         End If
 
-                    Case 3
+                    Case C_日付
                         '日付
                         If .mintFlag = 1 Then
                             intJ = intJ + 1
@@ -832,7 +832,7 @@ Public Class RptSK5018_Out
                             dtbTitle.Rows.Add(drw)
                         End If
 
-                    Case 4
+                    Case C_大分
                         '大分類
                         If .mintFlag = 1 Then
                             intJ = intJ + 1
@@ -847,7 +847,7 @@ Public Class RptSK5018_Out
                             dtbTitle.Rows.Add(drw)
                         End If
 
-                    Case 5
+                    Case C_分類
                         '分類
                         If .mintFlag = 1 Then
                             intJ = intJ + 1
@@ -862,7 +862,7 @@ Public Class RptSK5018_Out
                             dtbTitle.Rows.Add(drw)
                         End If
 
-                    Case 6
+                    Case C_部門
                         '部門
                         If .mintFlag = 1 Then
                             intJ = intJ + 1
@@ -890,7 +890,7 @@ Public Class RptSK5018_Out
                             dtbTitle.Rows.Add(drw)
                         End If
 
-                    Case 7
+                    Case C_仕入先
                         '仕入先
                         If .mintFlag = 1 Then
                             intJ = intJ + 1
@@ -919,7 +919,7 @@ Public Class RptSK5018_Out
                             dtbTitle.Rows.Add(drw)
                         End If
 
-                    Case 8
+                    Case C_メーカー
                         'メーカー
                         If .mintFlag = 1 Then
                             intJ = intJ + 1
@@ -948,7 +948,7 @@ Public Class RptSK5018_Out
                             dtbTitle.Rows.Add(drw)
                         End If
 
-                    Case 9
+                    Case C_商品
                         '商品
                         If .mintFlag = 1 Then
                             intJ = intJ + 1
@@ -963,7 +963,7 @@ Public Class RptSK5018_Out
                             dtbTitle.Rows.Add(drw)
                         End If
 
-                    Case 10
+                    Case C_得意先
                         '得意先
                         If .mintFlag = 1 Then
                             intJ = intJ + 1
@@ -978,7 +978,7 @@ Public Class RptSK5018_Out
                             dtbTitle.Rows.Add(drw)
                         End If
 
-                    Case 11
+                    Case C_担当者
                         '担当者
                         If .mintFlag = 1 Then
                             intJ = intJ + 1
@@ -993,7 +993,7 @@ Public Class RptSK5018_Out
                             dtbTitle.Rows.Add(drw)
                         End If
 
-                    Case 12
+                    Case C_クラス
                         'クラス
                         If .mintFlag = 1 Then
                             intJ = intJ + 1
@@ -1008,7 +1008,7 @@ Public Class RptSK5018_Out
                             dtbTitle.Rows.Add(drw)
                         End If
 
-                    Case 13
+                    Case C_委託
                         '委託
                         If .mintFlag = 1 Then
                             intJ = intJ + 1
@@ -1023,7 +1023,7 @@ Public Class RptSK5018_Out
                             dtbTitle.Rows.Add(drw)
                         End If
 
-                    Case 14
+                    Case C_レポート
                         'レポート
                         If .mintFlag = 1 Then
                             intJ = intJ + 1
@@ -1038,7 +1038,7 @@ Public Class RptSK5018_Out
                             dtbTitle.Rows.Add(drw)
                         End If
 
-                    Case 15
+                    Case C_レジ
                         'レジ
                         If .mintFlag = 1 Then
                             intJ = intJ + 1
@@ -1053,7 +1053,7 @@ Public Class RptSK5018_Out
                             dtbTitle.Rows.Add(drw)
                         End If
 
-                    Case 16
+                    Case C_品番
                         '品番
                         If .mintFlag = 1 Then
                             intJ = intJ + 1
@@ -1067,7 +1067,7 @@ Public Class RptSK5018_Out
 
                             dtbTitle.Rows.Add(drw)
                         End If
-                    Case 17
+                    Case C_カラー
                         'カラー
                         If .mintFlag = 1 Then
                             intJ = intJ + 1
@@ -1082,7 +1082,7 @@ Public Class RptSK5018_Out
                             dtbTitle.Rows.Add(drw)
                         End If
 
-                    Case 18
+                    Case C_サイズ
                         'サイズ
                         If .mintFlag = 1 Then
                             intJ = intJ + 1
@@ -1097,7 +1097,7 @@ Public Class RptSK5018_Out
                             dtbTitle.Rows.Add(drw)
                         End If
 
-                    Case 19
+                    Case C_季節
                         '季節
                         If .mintFlag = 1 Then
                             intJ = intJ + 1
@@ -1125,7 +1125,7 @@ Public Class RptSK5018_Out
                             dtbTitle.Rows.Add(drw)
                         End If
 
-                    Case 20
+                    Case C_年月日
                         '年月日
                         If .mintFlag = 1 Then
                             intJ = intJ + 1

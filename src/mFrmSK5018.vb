@@ -866,7 +866,7 @@ Public Class mFrmSK5018
             Else
                 .mintToTxtFlag = 0
             End If
-            If intI = 16 Then    '品番
+            If intI = C_品番 Then
                 .mstrInitFrom = strData(13).Trim
                 .mstrInitTo = strData(14).Trim
             Else
